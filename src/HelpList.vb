@@ -9,7 +9,7 @@ Public Class HelpList
     Public Sub New()
         Me.Controls.Add(DataGridView1)
         Me.ClientSize = New Size(600, 400)
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
     End Sub
 
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
