@@ -87,8 +87,8 @@ Public Class ValraTroTests
         Return {screen.tbalance.Text, screen.tscale1.Text, screen.tscale2.Text, screen.tscale3.Text, screen.tscale4.Text, screen.tscale5.Text}
     End Function
 
-    Private Shared Function GridColumn(ByVal screen As ValraTro, ByVal name As String) As String()
-        Return screen.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(name).Value)).ToArray()
+    Private Shared Function GridColumn(ByVal grid As DataGridView, ByVal name As String) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(name).Value)).ToArray()
     End Function
 
     <Fact>
@@ -129,7 +129,7 @@ Public Class ValraTroTests
                       Dim listed As String() = Nothing
                       OnDialog(Sub(list)
                                    Dim grid = CType(list, HelpList).DataGridView1
-                                   listed = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("acctcode").Value)).ToArray()
+                                   listed = GridColumn(grid, "acctcode")
                                    grid.CurrentCell = grid.Rows(1).Cells("acctcode")
                                    PressKey(list, Keys.Enter)
                                End Sub)
@@ -142,7 +142,7 @@ Public Class ValraTroTests
                       Assert.Equal("C2", screen.acctcode.Text)
 
                       ShowReport(screen)
-                      Assert.Equal({"C2"}, GridColumn(screen, "acctcode"))
+                      Assert.Equal({"C2"}, GridColumn(screen.DataGridView1, "acctcode"))
                       Assert.Equal("300.00", screen.tbalance.Text)
                   End Sub)
     End Sub
@@ -152,14 +152,14 @@ Public Class ValraTroTests
         MakeDb(Company)
         RunScreen(Sub(screen)
                       ShowReport(screen)
-                      Assert.Equal({"C1", "C1", "C2"}, GridColumn(screen, "acctcode"))
-                      Assert.Equal({"2", "3", "4"}, GridColumn(screen, "docnumber"))
-                      Assert.Equal({150.0, 0, 0}, GridColumn(screen, "collamnt").Select(Function(v) Val(v)).ToArray())
+                      Assert.Equal({"C1", "C1", "C2"}, GridColumn(screen.DataGridView1, "acctcode"))
+                      Assert.Equal({"2", "3", "4"}, GridColumn(screen.DataGridView1, "docnumber"))
+                      Assert.Equal({150.0, 0, 0}, GridColumn(screen.DataGridView1, "collamnt").Select(Function(v) Val(v)).ToArray())
                       Assert.Equal({"400.00", "50.00", "50.00", "300.00", "00.00", "00.00"}, Totals(screen))
 
                       screen.BranAll.PerformClick()
                       ShowReport(screen)
-                      Assert.Equal({"C1", "C1", "C2", "C3", "C3"}, GridColumn(screen, "acctcode"))
+                      Assert.Equal({"C1", "C1", "C2", "C3", "C3"}, GridColumn(screen.DataGridView1, "acctcode"))
                       Assert.Equal({"510.00", "50.00", "50.00", "300.00", "30.00", "80.00"}, Totals(screen))
                   End Sub)
     End Sub
@@ -170,7 +170,7 @@ Public Class ValraTroTests
         RunScreen(Sub(screen)
                       screen.ShowCLmtExceed.Checked = True
                       ShowReport(screen)
-                      Assert.Equal({"2"}, GridColumn(screen, "docnumber"))
+                      Assert.Equal({"2"}, GridColumn(screen.DataGridView1, "docnumber"))
                       Assert.Equal("50.00", screen.tbalance.Text)
                   End Sub)
     End Sub
