@@ -135,10 +135,10 @@ Public Class ValraTro
             If Len(Trim(sbranlist)) <> 0 Then
                 sbranlist = sbranlist & ","
             End If
-            ' Only the first character of each checked item goes into the list, and it is not
-            ' quoted. For example, items "1 - A" and "2 - B" give 1,2, which is placed directly
+            ' The branch code before " - " of each checked item goes into the list, and it is not
+            ' quoted. For example, items "1 - A" and "10 - B" give 1,10, which is placed directly
             ' inside IN(...).
-            sbranlist = sbranlist & Microsoft.VisualBasic.Left(UCase(Obj.ToString), 1)
+            sbranlist = sbranlist & Split(UCase(Obj.ToString), " - ")(0)
         Next
         ' Nothing is queried unless at least one branch is checked.
         If Not (Len(Trim(sbranlist)) > 0) Then
@@ -438,7 +438,7 @@ Public Class ValraTro
             Next
             If mdueamnt <> 0 Then
                 msign += 1
-                dtNewTable.Rows.Add(msign, brno, mvocht, mdocdate, mdueamnt, mcollamnt, mbalamnt, mscale1, mscale2, mscale3, mscale4, mscale5)
+                dtNewTable.Rows.Add(msign, brno, mvocht, mdocdate, Math.Round(mdueamnt, 2), Math.Round(mcollamnt, 2), Math.Round(mbalamnt, 2), Math.Round(mscale1, 2), Math.Round(mscale2, 2), Math.Round(mscale3, 2), Math.Round(mscale4, 2), Math.Round(mscale5, 2))
             End If
             dtNewTable.AcceptChanges()
             DataGridView1.DataSource = dtNewTable.DefaultView
@@ -456,8 +456,10 @@ Public Class ValraTro
             .Columns("acctcode").Width = 100
             .Columns("acctdesc").HeaderText = "Name"
             .Columns("acctdesc").Width = 250
-            .Columns("creditdays").HeaderText = "Credit Days"
-            .Columns("creditdays").Width = 100
+            If ShowDocWise.Checked = True Then
+                .Columns("creditdays").HeaderText = "Credit Days"
+                .Columns("creditdays").Width = 100
+            End If
             If ShowDocWise.Checked = True Then
                 .Columns("docdate").HeaderText = "DocDate"
                 .Columns("docdate").Width = 80
@@ -756,9 +758,9 @@ Public Class ValraTro
         BranchList.ClearSelected()
         For I = 0 To BranchList.Items.Count - 1
             BranchList.SelectedItem = I
-            ' This uses the same first-character branch code rule as Show Report. Every item other
-            ' than the user's branch is unchecked.
-            If Val(Microsoft.VisualBasic.Left(UCase(BranchList.Items(I).ToString), 1)) = sBranCode Then
+            ' This uses the same branch code rule as Show Report. Every item other than the user's
+            ' branch is unchecked.
+            If Val(Split(UCase(BranchList.Items(I).ToString), " - ")(0)) = sBranCode Then
                 BranchList.SetItemCheckState(I, CheckState.Checked)
             Else
                 BranchList.SetItemCheckState(I, CheckState.Unchecked)

@@ -16,16 +16,16 @@ Public Class ValraTroTests
     End Function
 
     ' Branch 1: C1 has invoices of 100, 200 and 50 and 250 collected; C2 one of 300 through
-    ' gltranlink; S1 is a supplier; C2's last invoice is after the as-on date. Branch 2: C3.
+    ' gltranlink; S1 is a supplier; C2's last invoice is after the as-on date. Branch 10: C3.
     Private Shared ReadOnly Company As String =
-        "insert into branches values (1,'Head Office'),(2,'North');" &
+        "insert into branches values (1,'Head Office'),(10,'North');" &
         "insert into glaccts values (1,'C1','Alpha Stores','CUSTOMERS'),(1,'C2','Beta Mart','PARTIES')," &
-        "(2,'C3','Gamma Traders','ACCOUNTS RECEIVABLE'),(1,'S1','Supplier','SUPPLIERS');" &
+        "(10,'C3','Gamma Traders','ACCOUNTS RECEIVABLE'),(1,'S1','Supplier','SUPPLIERS');" &
         "insert into glmast values (1,'SI','1',30),(1,'SI','2',30),(1,'SI','3',30),(1,'SI','4',90);" &
         "insert into gltran values (1,'C1'," & Ago(120) & ",'SI','1',100,1,0),(1,'C1'," & Ago(45) & ",'SI','2',200,1,0)," &
         "(1,'C1'," & Ago(10) & ",'SI','3',50,1,0),(1,'C1'," & Ago(5) & ",'RC','1',250,-1,0)," &
         "(1,'S1'," & Ago(20) & ",'PI','1',500,1,0),(1,'C2'," & Ago(-5) & ",'SI','7',70,1,0)," &
-        "(2,'C3'," & Ago(100) & ",'SI','5',30,1,0),(2,'C3'," & Ago(200) & ",'SI','6',80,1,0);" &
+        "(10,'C3'," & Ago(100) & ",'SI','5',30,1,0),(10,'C3'," & Ago(200) & ",'SI','6',80,1,0);" &
         "insert into gltranlink values (1," & Ago(70) & ",'SI','4','C2',300,'SALES',300,0);"
 
     Private Shared Sub MakeDb(ByVal inserts As String)
@@ -97,7 +97,7 @@ Public Class ValraTroTests
         RunScreen(Sub(screen)
                       Dim version = FileVersionInfo.GetVersionInfo(GetType(ValraTro).Assembly.Location).FileVersion
                       Assert.Equal("Customer Aging @ Sample Trading Co. (ADMIN) Ver. " & version, screen.Text)
-                      Assert.Equal({"1 - Head Office", "2 - North"}, screen.BranchList.Items.Cast(Of String).ToArray())
+                      Assert.Equal({"1 - Head Office", "10 - North"}, screen.BranchList.Items.Cast(Of String).ToArray())
                       Assert.Equal({0}, screen.BranchList.CheckedIndices.Cast(Of Integer).ToArray())
                       Assert.True(screen.BranchList.Visible)
                   End Sub)
@@ -161,6 +161,12 @@ Public Class ValraTroTests
                       ShowReport(screen)
                       Assert.Equal({"C1", "C1", "C2", "C3", "C3"}, GridColumn(screen.DataGridView1, "acctcode"))
                       Assert.Equal({"510.00", "50.00", "50.00", "300.00", "30.00", "80.00"}, Totals(screen))
+
+                      screen.ShowDocWise.Checked = False
+                      ShowReport(screen)
+                      Assert.Equal({"C1", "C2", "C3"}, GridColumn(screen.DataGridView1, "acctcode"))
+                      Assert.Equal({"100", "300", "110"}, GridColumn(screen.DataGridView1, "balamnt"))
+                      Assert.Equal("Bw_1_30", screen.DataGridView1.Columns("scale1").HeaderText)
                   End Sub)
     End Sub
 
