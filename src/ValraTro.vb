@@ -459,8 +459,6 @@ Public Class ValraTro
             If ShowDocWise.Checked = True Then
                 .Columns("creditdays").HeaderText = "Credit Days"
                 .Columns("creditdays").Width = 100
-            End If
-            If ShowDocWise.Checked = True Then
                 .Columns("docdate").HeaderText = "DocDate"
                 .Columns("docdate").Width = 80
                 .Columns("doctype").HeaderText = "DocType"
