@@ -44,7 +44,7 @@ Public Class ValraTro
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
-    Private Sub gltranlist_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ValraTro_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mVersion As String = ""
         Dim mReportFileName As String = Me.GetType().Assembly.GetName().Name
         mReportFileName = mReportFileName & ".dll"
@@ -99,14 +99,14 @@ Public Class ValraTro
 
     End Sub
 
-    Private Sub custcdfm_KeyDown(sender As Object, e As KeyEventArgs) Handles acctcode.KeyDown
+    Private Sub acctcode_KeyDown(sender As Object, e As KeyEventArgs) Handles acctcode.KeyDown
         If e.KeyCode = Keys.F2 Then
             acctcode.Text = HelpShow("custcode", Me.Name, acctcode.Text, "acctcode", sBranCode, "")
             acctcode.Focus()
         End If
     End Sub
 
-    Private Sub h_custcdfm_Click(sender As Object, e As EventArgs) Handles h_acctcode.Click
+    Private Sub h_acctcode_Click(sender As Object, e As EventArgs) Handles h_acctcode.Click
         acctcode.Text = HelpShow("custcode", Me.Name, acctcode.Text, "acctcode", sBranCode, "")
         acctcode.Focus()
     End Sub
@@ -549,7 +549,7 @@ Public Class ValraTro
     End Sub
 
 
-    Private Sub gltranlist_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+    Private Sub ValraTro_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
         Me.Cursor = Cursors.Default
     End Sub
 
