@@ -46,12 +46,12 @@ Public Class ValraTro
 
     Private Sub ValraTro_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mVersion As String = ""
-        Dim mReportFileName As String = Me.GetType().Assembly.GetName().Name
-        mReportFileName = mReportFileName & ".dll"
+        Dim mDllFileName As String = Me.GetType().Assembly.GetName().Name
+        mDllFileName = mDllFileName & ".dll"
         ' If the assembly's dll is not found under sComponentPath, the title ends with an empty
         ' version.
-        If IO.File.Exists(sComponentPath & "\" & mReportFileName) Then
-            Dim info As Object = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & mReportFileName)
+        If IO.File.Exists(sComponentPath & "\" & mDllFileName) Then
+            Dim info As Object = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & mDllFileName)
             mVersion = info.FileVersion.ToString()
         End If
         Me.Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") Ver. " & mVersion
@@ -151,15 +151,15 @@ Public Class ValraTro
         Dim dtSum As DataTable
         Dim brno As Integer
         Dim mbranno As Integer
-        Dim mvocht As String
-        Dim mdocno As String
-        Dim mdocdate As String
+        Dim mgroupacct As String
+        Dim macctcode As String
+        Dim mgroupdesc As String
         Dim mdocdays As Double
         Dim mdueamnt As Double
         Dim mcollamnt As Double
         Dim mbalamnt As Double
         Dim mscale1, mscale2, mscale3, mscale4, mscale5 As Double
-        Dim msign As Integer
+        Dim mrowno As Integer
         Dim I As Integer
         Dim J As Integer
 
@@ -261,17 +261,17 @@ Public Class ValraTro
             mbranno = 0
             ' The "." value never matches a real account code, so the first row always triggers
             ' the lookup.
-            mdocno = "."
+            macctcode = "."
             mcollamnt = 0
             For I = 0 To dtTrans.Rows.Count - 1
                 ' A new branch and account pair starts here. Its collection total is looked up
                 ' once and then used up across the rows that follow.
-                If mbranno <> Val(dtTrans.Rows(I)("brancode")) Or mdocno <> dtTrans.Rows(I)("acctcode") Then
+                If mbranno <> Val(dtTrans.Rows(I)("brancode")) Or macctcode <> dtTrans.Rows(I)("acctcode") Then
                     mbranno = dtTrans.Rows(I)("brancode")
-                    mdocno = dtTrans.Rows(I)("acctcode")
+                    macctcode = dtTrans.Rows(I)("acctcode")
                     mcollamnt = 0
                     For J = 0 To dtSum.Rows.Count - 1
-                        If dtSum.Rows(J)("brancode") = mbranno And dtSum.Rows(J)("acctcode") = mdocno Then
+                        If dtSum.Rows(J)("brancode") = mbranno And dtSum.Rows(J)("acctcode") = macctcode Then
                             mcollamnt = Val(dtSum.Rows(J)("collamnt"))
                             Exit For
                         End If
@@ -281,7 +281,7 @@ Public Class ValraTro
                 ' first. For example, documents of 100, 200 and 50 with 250 collected become
                 ' balances 0, 50 and 50, and 150 is carried into the second row. Rows already at
                 ' zero or below are skipped, and so is a net collection that is not positive.
-                If mbranno = Val(dtTrans.Rows(I)("brancode")) And mdocno = dtTrans.Rows(I)("acctcode") And mcollamnt > 0 And Val(dtTrans.Rows(I)("balamnt")) > 0 Then
+                If mbranno = Val(dtTrans.Rows(I)("brancode")) And macctcode = dtTrans.Rows(I)("acctcode") And mcollamnt > 0 And Val(dtTrans.Rows(I)("balamnt")) > 0 Then
                     If Val(dtTrans.Rows(I)("balamnt")) >= mcollamnt Then
                         dtTrans.Rows(I)("collamnt") = Val(dtTrans.Rows(I)("collamnt")) + mcollamnt
                         mcollamnt = 0
@@ -392,9 +392,9 @@ Public Class ValraTro
             dtNewTable.Columns.Add("scale5", GetType(String))
 
             brno = 0
-            mvocht = "."
-            mdocdate = ""
-            msign = 0
+            mgroupacct = "."
+            mgroupdesc = ""
+            mrowno = 0
             mdueamnt = 0
             mcollamnt = 0
             mbalamnt = 0
@@ -406,16 +406,14 @@ Public Class ValraTro
             For I = 0 To dtTrans.Rows.Count - 1
                 ' Rows are summed per branch and account, which relies on the sort order above. A
                 ' group is written out only when its due total is not zero.
-                If brno <> Val(dtTrans.Rows(I)("brancode")) Or mvocht <> dtTrans.Rows(I)("acctcode") Then
+                If brno <> Val(dtTrans.Rows(I)("brancode")) Or mgroupacct <> dtTrans.Rows(I)("acctcode") Then
                     If mdueamnt <> 0 Then
-                        msign += 1
-                        dtNewTable.Rows.Add(msign, brno, mvocht, mdocdate, Math.Round(mdueamnt, 2), Math.Round(mcollamnt, 2), Math.Round(mbalamnt, 2), Math.Round(mscale1, 2), Math.Round(mscale2, 2), Math.Round(mscale3, 2), Math.Round(mscale4, 2), Math.Round(mscale5, 2))
+                        mrowno += 1
+                        dtNewTable.Rows.Add(mrowno, brno, mgroupacct, mgroupdesc, Math.Round(mdueamnt, 2), Math.Round(mcollamnt, 2), Math.Round(mbalamnt, 2), Math.Round(mscale1, 2), Math.Round(mscale2, 2), Math.Round(mscale3, 2), Math.Round(mscale4, 2), Math.Round(mscale5, 2))
                     End If
                     brno = Val(dtTrans.Rows(I)("brancode"))
-                    mvocht = dtTrans.Rows(I)("acctcode")
-                    ' In this mode mdocdate holds the account name, which fills the acctdesc
-                    ' column.
-                    mdocdate = dtTrans.Rows(I)("acctdesc")
+                    mgroupacct = dtTrans.Rows(I)("acctcode")
+                    mgroupdesc = dtTrans.Rows(I)("acctdesc")
                     mdueamnt = 0
                     mcollamnt = 0
                     mbalamnt = 0
@@ -425,7 +423,7 @@ Public Class ValraTro
                     mscale4 = 0
                     mscale5 = 0
                 End If
-                If brno = Val(dtTrans.Rows(I)("brancode")) And mvocht = dtTrans.Rows(I)("acctcode") Then
+                If brno = Val(dtTrans.Rows(I)("brancode")) And mgroupacct = dtTrans.Rows(I)("acctcode") Then
                     mdueamnt += Val(dtTrans.Rows(I)("dueamnt"))
                     mcollamnt += Val(dtTrans.Rows(I)("collamnt"))
                     mbalamnt += Val(dtTrans.Rows(I)("balamnt"))
@@ -437,8 +435,8 @@ Public Class ValraTro
                 End If
             Next
             If mdueamnt <> 0 Then
-                msign += 1
-                dtNewTable.Rows.Add(msign, brno, mvocht, mdocdate, Math.Round(mdueamnt, 2), Math.Round(mcollamnt, 2), Math.Round(mbalamnt, 2), Math.Round(mscale1, 2), Math.Round(mscale2, 2), Math.Round(mscale3, 2), Math.Round(mscale4, 2), Math.Round(mscale5, 2))
+                mrowno += 1
+                dtNewTable.Rows.Add(mrowno, brno, mgroupacct, mgroupdesc, Math.Round(mdueamnt, 2), Math.Round(mcollamnt, 2), Math.Round(mbalamnt, 2), Math.Round(mscale1, 2), Math.Round(mscale2, 2), Math.Round(mscale3, 2), Math.Round(mscale4, 2), Math.Round(mscale5, 2))
             End If
             dtNewTable.AcceptChanges()
             DataGridView1.DataSource = dtNewTable.DefaultView
