@@ -21,7 +21,7 @@ Public Class ValraTro
             Case Keys.Enter
                 ' Matching is on the exact type name, so controls derived from these types keep
                 ' the normal Enter behaviour.
-                Select Case Me.ActiveControl.GetType().Name.Trim().ToString().ToUpper()
+                Select Case Me.ActiveControl.GetType().Name.ToUpper()
                     Case "MaskedTextBox".ToUpper()
                         SendKeys.Send("{tab}")
                         Return True
@@ -51,8 +51,7 @@ Public Class ValraTro
         ' If the assembly's dll is not found under sComponentPath, the title ends with an empty
         ' version.
         If IO.File.Exists(sComponentPath & "\" & mDllFileName) Then
-            Dim info As Object = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & mDllFileName)
-            mVersion = info.FileVersion.ToString()
+            mVersion = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & mDllFileName).FileVersion.ToString()
         End If
         Me.Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") Ver. " & mVersion
         Me.Tag = sFormpara
@@ -74,15 +73,13 @@ Public Class ValraTro
         On Error GoTo 0
         calcdate.Value = mcalcdate
 
-        Dim mdt As DataTable
         Dim I As Integer
         BranchList.Enabled = True
         BranchList.Items.Clear()
-        mdt = dtbranches
-        For I = 0 To mdt.Rows.Count - 1
-            BranchList.Items.Add(mdt.Rows(I).Item("brancode") & " - " & mdt.Rows(I).Item("brandesc"))
+        For I = 0 To dtbranches.Rows.Count - 1
+            BranchList.Items.Add(dtbranches.Rows(I).Item("brancode") & " - " & dtbranches.Rows(I).Item("brandesc"))
             ' Only the user's own branch starts checked.
-            If mdt.Rows(I).Item("brancode") = sBranCode Then
+            If dtbranches.Rows(I).Item("brancode") = sBranCode Then
                 BranchList.SetItemCheckState(I, CheckState.Checked)
             End If
         Next
@@ -346,7 +343,6 @@ Public Class ValraTro
 
         End If
 
-        dtTable = New DataTable("RptTable")
         dtTable = dtTrans
 
 
@@ -531,14 +527,12 @@ Public Class ValraTro
         End If
         ' Only destinations 1 and 2 produce output. Both show the HTML in a modal viewer.
         If destout = 1 Or destout = 2 Then
-            Dim mFileName As String
             Me.Cursor = Cursors.Default
-            mFileName = ""
-            mFileName = ConvertToHtmlFile()
+            Dim mHtml As String = ConvertToHtml()
             Me.Cursor = Cursors.Default
             Dim oForm As New ShowHTMLRpt
             With oForm
-                .WebBrowser1.DocumentText = mFileName
+                .WebBrowser1.DocumentText = mHtml
                 .ShowDialog()
             End With
         End If
@@ -559,8 +553,7 @@ Public Class ValraTro
     ''' Builds the whole statement as one HTML string from the grid's current columns and rows. No
     ''' file is written.
     ''' </summary>
-    Private Function ConvertToHtmlFile() As String
-        Dim retFile As String = ""
+    Private Function ConvertToHtml() As String
         Dim reporttoprint As New StringBuilder()
         reporttoprint.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
         reporttoprint.Append("<head>")
@@ -579,10 +572,8 @@ Public Class ValraTro
         reporttoprint.Append("<center><h3>As On dated : " & Format(calcdate.Value, sDtFormatMMM) & "</center></h3>")
         reporttoprint.Append("<br />")
 
-        Dim rptReqFields As String = ""
-        rptReqFields = "ROWID,BRANCODE,ACCTCODE,ACCTDESC,DOCDATE,DOCTYPE,DOCNUMBER,DOCDAYS,DUEAMNT,COLLAMNT,BALAMNT,SCALE1,SCALE2,SCALE3,SCALE4,SCALE5"
-        Dim rptRightAlign As String = ""
-        rptRightAlign = "ROWID,DUEAMNT,COLLAMNT,BALAMNT,SCALE1,SCALE2,SCALE3,SCALE4,SCALE5"
+        Dim rptReqFields As String = "ROWID,BRANCODE,ACCTCODE,ACCTDESC,DOCDATE,DOCTYPE,DOCNUMBER,DOCDAYS,DUEAMNT,COLLAMNT,BALAMNT,SCALE1,SCALE2,SCALE3,SCALE4,SCALE5"
+        Dim rptRightAlign As String = "ROWID,DUEAMNT,COLLAMNT,BALAMNT,SCALE1,SCALE2,SCALE3,SCALE4,SCALE5"
 
         reporttoprint.Append("<p class='ex1'>")
         reporttoprint.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
@@ -734,8 +725,7 @@ Public Class ValraTro
         reporttoprint.Append("</p>")
         reporttoprint.Append("</body>")
         reporttoprint.Append("</html>")
-        retFile = reporttoprint.ToString()
-        Return retFile
+        Return reporttoprint.ToString()
     End Function
 
     Private Sub BranAll_Click(sender As Object, e As EventArgs) Handles BranAll.Click

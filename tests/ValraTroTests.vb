@@ -219,7 +219,7 @@ Public Class ValraTroTests
                       OnDialog(Sub(viewer) shown = viewer)
                       screen.cmdPrnt.PerformClick()
                       Assert.IsType(Of ShowHTMLRpt)(shown)
-                      Dim html As String = GetType(ValraTro).GetMethod("ConvertToHtmlFile", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(screen, Nothing)
+                      Dim html As String = GetType(ValraTro).GetMethod("ConvertToHtml", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(screen, Nothing)
                       Assert.Contains("<h1>Sample Trading Co.</center>", html)
                       Assert.Contains("Customer Aging Statement", html)
                       Assert.Contains("As On dated : " & Format(AsOn, "dd/MMM/yyyy"), html)
